@@ -204,7 +204,7 @@ Public Class frmMain
 
         Else
             For i = 0 To terminalsParser.ErrorCount Step 1
-                MsgBox(terminalsParser.Error(i))
+                MsgBox(terminalsParser.ErrorMessage(i))
             Next
         End If
         Return DialogResult.No
@@ -259,7 +259,7 @@ Public Class frmMain
             Case Else
                 Dim i As Integer
                 For i = 0 To terminalsParser.ErrorCount Step 1
-                    MsgBox(terminalsParser.Error(i))
+                    MsgBox(terminalsParser.ErrorMessage(i))
                 Next
                 CloseCurrentFile()
         End Select

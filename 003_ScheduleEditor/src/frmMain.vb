@@ -363,7 +363,7 @@ Public Class frmMain
 
     ''' <summary>
     ''' Returns OK on success, Cancel when the dialog is cancelled, and No for a blank name or
-    ''' another status. On StatusError nothing is assigned, so callers get None, which is never OK.
+    ''' another status. On SaveFailed nothing is assigned, so callers get None, which is never OK.
     ''' </summary>
     Private Function SaveCurrentFile(ByVal bShowDialog As Boolean) As Windows.Forms.DialogResult
 
@@ -407,9 +407,9 @@ Public Class frmMain
 
                 SaveCurrentFile = DialogResult.OK
 
-            ElseIf status = classScheduleDataParser.statusType.StatusError Then
+            ElseIf status = classScheduleDataParser.statusType.SaveFailed Then
                 For i As Integer = 0 To scheduleParser.ErrorCount
-                    MsgBox(scheduleParser.GetErrorMessage(i), MsgBoxStyle.OkOnly)
+                    MsgBox(scheduleParser.ErrorMessage(i), MsgBoxStyle.OkOnly)
                 Next
 
             Else
@@ -484,7 +484,7 @@ Public Class frmMain
                 EnableDisableSaveButton()
             Else
                 For i As Integer = 0 To scheduleParser.ErrorCount
-                    MsgBox(scheduleParser.GetErrorMessage(i), MsgBoxStyle.OkOnly)
+                    MsgBox(scheduleParser.ErrorMessage(i), MsgBoxStyle.OkOnly)
                 Next
                 ' On a failed import the grids and header fields are cleared, so nothing partial
                 ' is left to be saved.
