@@ -130,6 +130,8 @@ Public Class frmMain
                     Application.Exit()
                 End If
             ElseIf result = MsgBoxResult.No Then
+                ' The edits are dropped, so the closing that Application.Exit raises does not ask again.
+                bIsChanged = False
                 Application.Exit()
             End If
 

@@ -73,6 +73,8 @@ Public Class frmMain
                         Application.Exit()
                     End If
                 ElseIf rsp = 7 Then 'No
+                    ' The edits are dropped, so the closing that Application.Exit raises does not ask again.
+                    bIsChanged = False
                     Application.Exit()
                 End If
             Else

@@ -259,7 +259,10 @@ Public Class frmMain
                     Application.Exit()
                 End If
             ElseIf result = MsgBoxResult.No Then
-                'no action required
+                ' The edits are dropped, so the closing that Application.Exit raises does not ask again.
+                bIsDeparturesChanged = False
+                bIsArrivalsChanged = False
+                bIsLocalsChanged = False
                 Application.Exit()
             End If
 

@@ -30,6 +30,8 @@ Namespace C1.Win.C1FlexGrid
         Private iReportedRow As Integer = 0
         Private iReportedCol As Integer = 0
         Private bQuiet As Boolean = False
+        Private bInitializing As Boolean = False
+        Private newRowEdit As RowColEventArgs = Nothing
 
         Public Event BeforeEdit(ByVal sender As Object, ByVal e As RowColEventArgs)
         Public Event ValidateEdit(ByVal sender As Object, ByVal e As ValidateEditEventArgs)
@@ -40,6 +42,7 @@ Namespace C1.Win.C1FlexGrid
         Public Sub New()
             Surface = New GridSurface(Me)
             Surface.Dock = DockStyle.Fill
+            Surface.AllowUserToAddRows = False
             Surface.AllowUserToDeleteRows = False
             Surface.AllowUserToResizeRows = False
             Controls.Add(Surface)
@@ -47,10 +50,15 @@ Namespace C1.Win.C1FlexGrid
             colItems = New ColumnCollection(Me)
         End Sub
 
+        ''' <summary>
+        ''' Between BeginInit and EndInit the designer sets the grid up, and it raises no GridChanged.
+        ''' </summary>
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+            bInitializing = True
         End Sub
 
         Public Sub EndInit() Implements ISupportInitialize.EndInit
+            bInitializing = False
         End Sub
 
         Public ReadOnly Property Rows() As RowCollection
@@ -229,10 +237,12 @@ Namespace C1.Win.C1FlexGrid
         End Sub
 
         Friend Sub OnGridChanged()
+            If bInitializing Then Exit Sub
             RaiseEvent GridChanged(Me, New GridChangedEventArgs())
         End Sub
 
         Private Sub Surface_CellBeginEdit(ByVal sender As Object, ByVal e As DataGridViewCellCancelEventArgs) Handles Surface.CellBeginEdit
+            newRowEdit = Nothing
             RaiseEvent BeforeEdit(Me, New RowColEventArgs(e.RowIndex + 1, e.ColumnIndex + 1))
         End Sub
 
@@ -244,7 +254,9 @@ Namespace C1.Win.C1FlexGrid
         End Sub
 
         Private Sub Surface_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles Surface.CellEndEdit
-            RaiseEvent AfterEdit(Me, New RowColEventArgs(e.RowIndex + 1, e.ColumnIndex + 1))
+            Dim args As New RowColEventArgs(e.RowIndex + 1, e.ColumnIndex + 1)
+            ' An edit in the new-row line is stored once the DataGridView has made the line a data row.
+            If Surface.Rows(e.RowIndex).IsNewRow Then newRowEdit = args Else RaiseEvent AfterEdit(Me, args)
         End Sub
 
         ' A check box stores its value at the click, not when the cursor leaves the cell.
@@ -277,6 +289,10 @@ Namespace C1.Win.C1FlexGrid
 
         Private Sub Surface_UserAddedRow(ByVal sender As Object, ByVal e As DataGridViewRowEventArgs) Handles Surface.UserAddedRow
             OnGridChanged()
+            If newRowEdit Is Nothing Then Exit Sub
+            Dim args As RowColEventArgs = newRowEdit
+            newRowEdit = Nothing
+            RaiseEvent AfterEdit(Me, args)
         End Sub
 
         Private Sub Surface_UserDeletedRow(ByVal sender As Object, ByVal e As DataGridViewRowEventArgs) Handles Surface.UserDeletedRow
@@ -302,7 +318,8 @@ Namespace C1.Win.C1FlexGrid
     End Class
 
     ''' <summary>
-    ''' A text cell whose editor is a drop-down of its column's ComboList when that list is set.
+    ''' A text cell whose editor is a drop-down of its column's ComboList when that list is set; the
+    ''' drop-down also takes typed text.
     ''' </summary>
     Friend Class ComboListCell
         Inherits DataGridViewTextBoxCell
@@ -310,18 +327,38 @@ Namespace C1.Win.C1FlexGrid
         Public Overrides ReadOnly Property EditType() As Type
             Get
                 If CStr(OwningColumn.Tag) = "" Then Return MyBase.EditType
-                Return GetType(DataGridViewComboBoxEditingControl)
+                Return GetType(ComboListEditor)
             End Get
         End Property
 
         Public Overrides Sub InitializeEditingControl(ByVal rowIndex As Integer, ByVal initialFormattedValue As Object, ByVal dataGridViewCellStyle As DataGridViewCellStyle)
-            MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
-            Dim combo As ComboBox = TryCast(DataGridView.EditingControl, ComboBox)
-            If combo Is Nothing Then Exit Sub
-            combo.DropDownStyle = ComboBoxStyle.DropDownList
+            Dim combo As ComboListEditor = TryCast(DataGridView.EditingControl, ComboListEditor)
+            ' Mono's text cell puts its own text box in place of the editor, so a drop-down skips it.
+            If combo Is Nothing Then
+                MyBase.InitializeEditingControl(rowIndex, initialFormattedValue, dataGridViewCellStyle)
+                Exit Sub
+            End If
+            combo.sInitial = CStr(initialFormattedValue)
+            combo.DropDownStyle = ComboBoxStyle.DropDown
             combo.Items.Clear()
             combo.Items.AddRange(CStr(OwningColumn.Tag).Split("|"c))
-            combo.SelectedItem = CStr(initialFormattedValue)
+            combo.Text = combo.sInitial
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' The drop-down editor; a typed or picked value marks the cell as edited.
+    ''' </summary>
+    Friend Class ComboListEditor
+        Inherits DataGridViewComboBoxEditingControl
+
+        Friend sInitial As String = ""
+
+        Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
+            MyBase.OnTextChanged(e)
+            If Text = sInitial OrElse EditingControlDataGridView Is Nothing Then Exit Sub
+            EditingControlValueChanged = True
+            EditingControlDataGridView.NotifyCurrentCellDirty(True)
         End Sub
     End Class
 
