@@ -42,6 +42,36 @@ Friend Class FormSession
     End Sub
 
     ''' <summary>
+    ''' Shows a program's main form, which runs its Load as the program's start does.
+    ''' </summary>
+    Public Function Show(Of TForm As {Form, New})() As TForm
+        Dim form As New TForm
+        form.Show()
+        Application.DoEvents()
+        Return form
+    End Function
+
+    ''' <summary>
+    ''' Clicks a form's Exit button and answers its question about unsaved changes.
+    ''' </summary>
+    Public Sub ClickExit(ByVal exitButton As Button, ByVal answer As String)
+        Reply(answer)
+        exitButton.PerformClick()
+        Application.DoEvents()
+        Assert.Equal({"Do you want to save changes before exit?"}, Messages)
+    End Sub
+
+    ''' <summary>
+    ''' With nothing changed, closing the window asks nothing and closes it.
+    ''' </summary>
+    Public Sub AssertClosesAtOnce(Of TForm As {Form, New})()
+        Dim form As TForm = Show(Of TForm)()
+        form.Close()
+        Assert.Empty(Messages)
+        Assert.True(form.IsDisposed)
+    End Sub
+
+    ''' <summary>
     ''' Queues replies: a button's text for a message box, the text to type for an input box.
     ''' </summary>
     Public Sub Reply(ByVal ParamArray answers() As String)
@@ -121,13 +151,12 @@ Friend Module GridInput
     End Sub
 
     ''' <summary>
-    ''' Clicks a check-box cell.
+    ''' Clicks a check-box cell, which toggles it.
     ''' </summary>
-    Friend Sub Tick(ByVal grid As C1FlexGrid, ByVal row As Integer, ByVal colName As String, ByVal value As Boolean)
+    Friend Sub Click(ByVal grid As C1FlexGrid, ByVal row As Integer, ByVal colName As String)
         MoveTo(grid, row, colName)
-        View(grid).BeginEdit(True)
-        CType(View(grid).CurrentCell, IDataGridViewEditingCell).EditingCellFormattedValue = value
-        View(grid).NotifyCurrentCellDirty(True)
+        Dim cell As DataGridViewCell = View(grid).CurrentCell
+        GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(View(grid), New Object() {New DataGridViewCellEventArgs(cell.ColumnIndex, cell.RowIndex)})
         Application.DoEvents()
     End Sub
 

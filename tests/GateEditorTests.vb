@@ -4,17 +4,10 @@ Imports C1.Win.C1FlexGrid
 Public Class GateEditorTests
     Private Const KSNA As String = "Tower\data\KSNA\scripts\KSNA_terminals.dat"
 
-    Private Shared Function Open() As frmMain
-        Dim form As New frmMain
-        form.Show()
-        Application.DoEvents()
-        Return form
-    End Function
-
     <Fact>
     Public Sub StartLoadsFirstAirportAndAirportChoiceLoadsAnother()
         Using session As New FormSession
-            Dim form As frmMain = Open()
+            Dim form = session.Show(Of frmMain)()
             Assert.Equal("KSNA", form.cbAirportList.SelectedItem)
             Assert.Equal("T1", form.fgTerminals(1, "TerminalID"))
             Assert.Equal("B2", form.fgGates(4, "Gate"))
@@ -34,7 +27,7 @@ Public Class GateEditorTests
     <Fact>
     Public Sub TerminalRenameReachesGatesAirlinesAndDropDowns()
         Using session As New FormSession
-            Dim form As frmMain = Open()
+            Dim form = session.Show(Of frmMain)()
             TypeInto(form.fgTerminals, 1, "TerminalID", "T9")
             Assert.Equal("T9", form.fgGates(1, "Terminal"))
             Assert.Equal("T9", form.fgGates(2, "Terminal"))
@@ -50,7 +43,7 @@ Public Class GateEditorTests
     <Fact>
     Public Sub TerminalIdMustBeUniqueAndNotEmpty()
         Using session As New FormSession
-            Dim form As frmMain = Open()
+            Dim form = session.Show(Of frmMain)()
             TypeInto(form.fgTerminals, 1, "TerminalID", "T2")
             form.fgTerminals.FinishEditing(True)
             TypeInto(form.fgTerminals, 2, "TerminalID", "")
@@ -65,7 +58,7 @@ Public Class GateEditorTests
     <Fact>
     Public Sub GateTerminalChangesThroughDropDownAndGatesStayUnique()
         Using session As New FormSession
-            Dim form As frmMain = Open()
+            Dim form = session.Show(Of frmMain)()
             TypeInto(form.fgGates, 1, "Terminal", "T2")
             Assert.Equal("T2", form.fgGates(1, "Terminal"))
             Assert.True(form.btnSave.Enabled)
@@ -80,7 +73,7 @@ Public Class GateEditorTests
     <Fact>
     Public Sub LeavingARowWithoutGateWarnsAndReturns()
         Using session As New FormSession
-            Dim form As frmMain = Open()
+            Dim form = session.Show(Of frmMain)()
             TypeInto(form.fgGates, 2, "Gate", "")
             Assert.Equal("A2", form.fgGates.Cols("Gate").ComboList)
             MoveTo(form.fgGates, 3, "Gate")
@@ -92,7 +85,7 @@ Public Class GateEditorTests
     <Fact>
     Public Sub AirlinesAreEditedAddedAndDeletedAndSaved()
         Using session As New FormSession
-            Dim form As frmMain = Open()
+            Dim form = session.Show(Of frmMain)()
             TypeInto(form.fgAirlines, 1, "Terminal", "T2")
             TypeInto(form.fgAirlines, 4, "Airline", "DAL")
             TypeInto(form.fgAirlines, 4, "Terminal", "T1")
@@ -115,12 +108,9 @@ Public Class GateEditorTests
     <InlineData("Cancel", False, True)>
     Public Sub ExitWithUnsavedEditsAsks(ByVal answer As String, ByVal saved As Boolean, ByVal stays As Boolean)
         Using session As New FormSession
-            Dim form As frmMain = Open()
+            Dim form = session.Show(Of frmMain)()
             TypeInto(form.fgAirlines, 1, "Terminal", "T2")
-            session.Reply(answer)
-            form.btnExit.PerformClick()
-            Application.DoEvents()
-            Assert.Equal({"Do you want to save changes before exit?"}, session.Messages)
+            session.ClickExit(form.btnExit, answer)
             Assert.Equal(saved, session.Lines(KSNA).Contains("AIRLINE" & vbTab & "AAL" & vbTab & "T2"))
             Assert.Equal(stays, form.Visible)
         End Using
@@ -129,10 +119,7 @@ Public Class GateEditorTests
     <Fact>
     Public Sub ClosingWithoutEditsExitsAtOnce()
         Using session As New FormSession
-            Dim form As frmMain = Open()
-            form.Close()
-            Assert.Empty(session.Messages)
-            Assert.True(form.IsDisposed)
+            session.AssertClosesAtOnce(Of frmMain)()
         End Using
     End Sub
 

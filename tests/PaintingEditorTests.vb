@@ -3,13 +3,6 @@ Imports PaintingEditor
 Public Class PaintingEditorTests
     Private Const PAINTINGS As String = "Tower\data\db\paintings.dat"
 
-    Private Shared Function Open() As frmMain
-        Dim form As New frmMain
-        form.Show()
-        Application.DoEvents()
-        Return form
-    End Function
-
     Private Shared Function Captions(ByVal combo As ComboBox) As String()
         Return combo.Items.Cast(Of Object)().Select(Function(item) combo.GetItemText(item)).ToArray()
     End Function
@@ -17,7 +10,7 @@ Public Class PaintingEditorTests
     <Fact>
     Public Sub StartListsAircraftAndPaintingsAndAircraftChoiceRefills()
         Using session As New FormSession
-            Dim form As frmMain = Open()
+            Dim form = session.Show(Of frmMain)()
             Assert.Equal({"B738 (Boeing 737-800)", "A320 (Airbus A320)", "B744 (Boeing 747-400)"}, Captions(form.cbAirplane))
             Assert.Equal({"AAL (American Airlines)", "UAL (United Airlines)", "DAL (Delta Air Lines)", "SWA (Southwest Airlines)"}, Captions(form.cbPaintings))
             Assert.Equal(0, form.cbPaintings.SelectedIndex)
@@ -31,7 +24,7 @@ Public Class PaintingEditorTests
     <Fact>
     Public Sub AddAsksForACodeAndRefusesOneTheAircraftHas()
         Using session As New FormSession
-            Dim form As frmMain = Open()
+            Dim form = session.Show(Of frmMain)()
             form.cbAirplane.SelectedIndex = 1
             session.Reply("")
             form.btnAddNew.PerformClick()
@@ -52,7 +45,7 @@ Public Class PaintingEditorTests
     Public Sub DeleteRemovesTheSelectedPaintingButNotTheLast()
         Using session As New FormSession
             session.WriteLines(PAINTINGS, "B738" & vbTab & "Boeing 737-800" & vbTab & "aal|ual|dal", "E190" & vbTab & "Embraer 190" & vbTab & "ual")
-            Dim form As frmMain = Open()
+            Dim form = session.Show(Of frmMain)()
             form.cbPaintings.SelectedIndex = 1
             form.btnDelete.PerformClick()
             Assert.Equal({"AAL (American Airlines)", "DAL (Delta Air Lines)"}, Captions(form.cbPaintings))
@@ -69,7 +62,7 @@ Public Class PaintingEditorTests
     <Fact>
     Public Sub SaveWritesLowerCaseCodesAndTurnsSaveOff()
         Using session As New FormSession
-            Dim form As frmMain = Open()
+            Dim form = session.Show(Of frmMain)()
             form.cbAirplane.SelectedIndex = 2
             session.Reply("Xyz")
             form.btnAddNew.PerformClick()
@@ -87,12 +80,9 @@ Public Class PaintingEditorTests
     <InlineData("Cancel", False, True)>
     Public Sub ExitWithUnsavedChangesAsks(ByVal answer As String, ByVal saved As Boolean, ByVal stays As Boolean)
         Using session As New FormSession
-            Dim form As frmMain = Open()
+            Dim form = session.Show(Of frmMain)()
             form.btnDelete.PerformClick()
-            session.Reply(answer)
-            form.btnExit.PerformClick()
-            Application.DoEvents()
-            Assert.Equal({"Do you want to save changes before exit?"}, session.Messages)
+            session.ClickExit(form.btnExit, answer)
             Assert.Equal(saved, session.Lines(PAINTINGS)(0).EndsWith(vbTab & "ual|dal|swa"))
             Assert.Equal(stays, form.Visible)
         End Using
@@ -101,10 +91,7 @@ Public Class PaintingEditorTests
     <Fact>
     Public Sub ClosingWithoutChangesExitsAtOnce()
         Using session As New FormSession
-            Dim form As frmMain = Open()
-            form.Close()
-            Assert.Empty(session.Messages)
-            Assert.True(form.IsDisposed)
+            session.AssertClosesAtOnce(Of frmMain)()
         End Using
     End Sub
 

@@ -259,9 +259,12 @@ Namespace C1.Win.C1FlexGrid
             If Surface.Rows(e.RowIndex).IsNewRow Then newRowEdit = args Else RaiseEvent AfterEdit(Me, args)
         End Sub
 
-        ' A check box stores its value at the click, not when the cursor leaves the cell.
-        Private Sub Surface_CurrentCellDirtyStateChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Surface.CurrentCellDirtyStateChanged
-            If Surface.IsCurrentCellDirty AndAlso TypeOf Surface.CurrentCell Is DataGridViewCheckBoxCell Then Surface.EndEdit()
+        ' A check box stores its value at the click, not when the cursor leaves the cell; Mono's check
+        ' box does not mark the cell as edited, so the click does.
+        Private Sub Surface_CellContentClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles Surface.CellContentClick
+            If Not (Surface.IsCurrentCellInEditMode AndAlso TypeOf Surface.CurrentCell Is DataGridViewCheckBoxCell) Then Exit Sub
+            Surface.NotifyCurrentCellDirty(True)
+            Surface.EndEdit()
         End Sub
 
         Private Sub Surface_CurrentCellChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Surface.CurrentCellChanged
