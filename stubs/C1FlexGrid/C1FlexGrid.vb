@@ -88,23 +88,23 @@ Namespace C1.Win.C1FlexGrid
         End Property
 
         Private Sub BuildColumns(ByVal value As String)
-                Surface.Columns.Clear()
-                For Each sEntry As String In value.Split(New Char() {";"c, ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
-                    Dim parts() As String = sEntry.Split(","c)
-                    If Trim(parts(0)) = "" Then Continue For
-                    Dim column As DataGridViewColumn
-                    If parts.Length > 2 AndAlso Trim(parts(2)) = "Boolean" Then
-                        column = New DataGridViewCheckBoxColumn()
-                    Else
-                        column = New DataGridViewTextBoxColumn()
-                        column.CellTemplate = New ComboListCell()
-                    End If
-                    column.Name = Trim(parts(0))
-                    column.HeaderText = If(parts.Length > 1, Trim(parts(1)), column.Name)
-                    column.Tag = ""
-                    Surface.Columns.Add(column)
-                Next
-                AllowSorting = eAllowSorting
+            Surface.Columns.Clear()
+            For Each sEntry As String In value.Split(New Char() {";"c, ControlChars.Cr, ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
+                Dim parts() As String = sEntry.Split(","c)
+                If Trim(parts(0)) = "" Then Continue For
+                Dim column As DataGridViewColumn
+                If parts.Length > 2 AndAlso Trim(parts(2)) = "Boolean" Then
+                    column = New DataGridViewCheckBoxColumn()
+                Else
+                    column = New DataGridViewTextBoxColumn()
+                    column.CellTemplate = New ComboListCell()
+                End If
+                column.Name = Trim(parts(0))
+                column.HeaderText = If(parts.Length > 1, Trim(parts(1)), column.Name)
+                column.Tag = ""
+                Surface.Columns.Add(column)
+            Next
+            AllowSorting = eAllowSorting
         End Sub
 
         Public Property StyleInfo() As String
