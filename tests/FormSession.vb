@@ -139,6 +139,16 @@ Friend Module GridInput
     End Sub
 
     ''' <summary>
+    ''' Clicks the first cell of each grid's new-row line.
+    ''' </summary>
+    Friend Sub MoveToNewRowLines(ByVal ParamArray grids() As C1FlexGrid)
+        For Each grid As C1FlexGrid In grids
+            View(grid).CurrentCell = View(grid)(0, View(grid).NewRowIndex)
+        Next
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
     ''' Types text into a cell, or picks it from the cell's drop-down, and commits it as Enter does.
     ''' </summary>
     Friend Sub TypeInto(ByVal grid As C1FlexGrid, ByVal row As Integer, ByVal colName As String, ByVal text As String)

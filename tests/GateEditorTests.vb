@@ -3,6 +3,7 @@ Imports C1.Win.C1FlexGrid
 
 Public Class GateEditorTests
     Private Const KSNA As String = "Tower\data\KSNA\scripts\KSNA_terminals.dat"
+    Private Const KORD As String = "Tower\data\KORD\scripts\KORD_terminals.dat"
 
     <Fact>
     Public Sub StartLoadsFirstAirportAndAirportChoiceLoadsAnother()
@@ -18,11 +19,45 @@ Public Class GateEditorTests
             Assert.Equal("A2", form.fgGates.Cols("Gate").ComboList)
 
             form.cbAirportList.SelectedItem = "KORD"
-            Assert.Equal("UAL", form.fgAirlines(1, "Airline"))
-            Assert.Equal(5, form.fgAirlines.Rows.Count)
+            AssertShowsFile(session, form, KORD)
             Assert.Empty(session.Messages)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AirportChoiceWithCursorOnNewRowLinesKeepsEveryLineAndSaveWritesThem()
+        Using session As New FormSession
+            Dim form = session.Show(Of frmMain)()
+            MoveToNewRowLines(form.fgTerminals, form.fgAirlines)
+            Dim lines() As String = session.Lines(KORD).Skip(1).ToArray()
+            form.cbAirportList.SelectedItem = "KORD"
+            AssertShowsFile(session, form, KORD)
+
+            TypeInto(form.fgAirlines, 1, "Terminal", "T2")
+            form.btnSave.PerformClick()
+            lines(6) = "AIRLINE" & vbTab & "UAL" & vbTab & "T2"
+            Assert.Equal(lines, session.Lines(KORD))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The grids hold every line of the file below its stand-in header, in order, and the terminal
+    ''' and airline grids end in the new-row line.
+    ''' </summary>
+    Private Shared Sub AssertShowsFile(ByVal session As FormSession, ByVal form As frmMain, ByVal file As String)
+        Assert.Equal(session.Lines(file).Skip(1), Shown("TERMINAL", form.fgTerminals).Concat(Shown("GATE", form.fgGates)).Concat(Shown("AIRLINE", form.fgAirlines)))
+        Assert.True(View(form.fgTerminals).Rows(form.fgTerminals.Rows.Count - 2).IsNewRow)
+        Assert.True(View(form.fgAirlines).Rows(form.fgAirlines.Rows.Count - 2).IsNewRow)
+    End Sub
+
+    ''' <summary>
+    ''' A grid's rows as file lines of the given type, the new-row line left out.
+    ''' </summary>
+    Private Shared Function Shown(ByVal type As String, ByVal grid As C1FlexGrid) As IEnumerable(Of String)
+        Return From r In Enumerable.Range(1, grid.Rows.Count - 1)
+               Where Not View(grid).Rows(r - 1).IsNewRow
+               Select type & vbTab & CStr(grid(r, 1)) & vbTab & CStr(grid(r, 2))
+    End Function
 
     <Fact>
     Public Sub TerminalRenameReachesGatesAirlinesAndDropDowns()

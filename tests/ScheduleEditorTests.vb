@@ -3,6 +3,7 @@ Imports C1.Win.C1FlexGrid
 
 Public Class ScheduleEditorTests
     Private Const KSNA As String = "Tower\data\KSNA\scripts\KSNA.scd"
+    Private Const KORD As String = "Tower\data\KORD\scripts\KORD.scd"
     Private Const COLUMNS As String = "Airport;Flight;Carrier;Time;Gate;AirplaneType;Painting;Direction;VIP,VIP,Boolean;Flags"
 
     Private Shared Function Tabbed(ByVal ParamArray fields() As String) As String
@@ -42,8 +43,43 @@ Public Class ScheduleEditorTests
             Assert.Equal(shown, form.cbAirportList.Text)
             Assert.Equal(shown & " weekday traffic", form.mtbScheduleName.Text)
             Assert.Equal(shown = "KSNA", "08:20".Equals(form.fgDataDepartures(1, "Time")))
+            If shown = "KORD" Then AssertShowsFile(session, form, KORD)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AirportChoiceWithCursorOnNewRowLinesKeepsEveryFlightAndSaveWritesThem()
+        Using session As New FormSession
+            Dim form = session.Show(Of frmMain)()
+            MoveToNewRowLines(form.fgDataDepartures, form.fgDataArrivals)
+            Dim lines() As String = session.Lines(KORD).Where(Function(line) Not line.StartsWith("#")).ToArray()
+            form.cbAirportList.SelectedItem = "KORD"
+            AssertShowsFile(session, form, KORD)
+
+            TypeInto(form.fgDataArrivals, 2, "Time", "11:45")
+            form.btnSave.PerformClick()
+            lines(1) = Tabbed("LASTMODDATE", form.mtbLastModDate.Text)
+            lines(7) = lines(7).Replace("11:30", "11:45")
+            Assert.Equal(lines, session.Lines(KORD))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The grids hold every DATA line of the file, in order, each grid above its new-row line.
+    ''' </summary>
+    Private Shared Sub AssertShowsFile(ByVal session As FormSession, ByVal form As frmMain, ByVal file As String)
+        Assert.Equal(session.Lines(file).Where(Function(line) line.StartsWith("DATA")),
+                     Shown("D", form.fgDataDepartures).Concat(Shown("A", form.fgDataArrivals)))
+    End Sub
+
+    ''' <summary>
+    ''' A grid's data rows as DATA lines of the given type; the grid's last row is its new-row line.
+    ''' </summary>
+    Private Shared Function Shown(ByVal type As String, ByVal grid As C1FlexGrid) As IEnumerable(Of String)
+        Assert.True(View(grid).Rows(grid.Rows.Count - 2).IsNewRow)
+        Return From r In Enumerable.Range(1, grid.Rows.Count - 2)
+               Select Tabbed("DATA", type, String.Join(vbTab, From c In {1, 2, 3, 4, 5, 6, 7, 8, 10} Select CStr(grid(r, c))))
+    End Function
 
     <Fact>
     Public Sub FlightsAreEditedAddedDeletedAndVipSetsFlags()

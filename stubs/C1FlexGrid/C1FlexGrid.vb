@@ -117,7 +117,13 @@ Namespace C1.Win.C1FlexGrid
             End Get
             Set(ByVal value As Boolean)
                 If value = Surface.AllowUserToAddRows Then Exit Property
-                Quietly(Sub() Surface.AllowUserToAddRows = value)
+                Quietly(Sub()
+                            ' Mono's DataGridView starts a new-row edit when the cursor enters the line and
+                            ' keeps it when the line is turned off; turned on again, it would then take
+                            ' the last data row for the line. Cancelling first ends that edit.
+                            If Surface.CurrentCell IsNot Nothing AndAlso Surface.CurrentCell.RowIndex = Surface.NewRowIndex Then Surface.CancelEdit()
+                            Surface.AllowUserToAddRows = value
+                        End Sub)
                 OnGridChanged()
             End Set
         End Property
@@ -207,8 +213,9 @@ Namespace C1.Win.C1FlexGrid
                 Return Surface(col - 1, row - 1).Value
             End Get
             Set(ByVal value As Object)
-                ' The new-row line stays blank until the user types into it.
-                If row < 1 OrElse col < 1 OrElse Surface.Rows(row - 1).IsNewRow Then Exit Property
+                If row < 1 OrElse col < 1 Then Exit Property
+                ' A value written into the new-row line makes it a data row, with the line below it.
+                If Surface.Rows(row - 1).IsNewRow Then Quietly(Sub() Surface.Rows.Add())
                 Surface(col - 1, row - 1).Value = value
             End Set
         End Property
