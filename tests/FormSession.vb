@@ -149,6 +149,22 @@ Friend Module GridInput
     End Sub
 
     ''' <summary>
+    ''' The grid's rows, the new-row line left out, as file lines: the prefix, then the cells of the
+    ''' given columns, split by tabs.
+    ''' </summary>
+    Friend Function Shown(ByVal grid As C1FlexGrid, ByVal prefix As String, ByVal ParamArray cols() As Integer) As IEnumerable(Of String)
+        Return From r In Enumerable.Range(1, grid.Rows.Count - 1)
+               Where Not View(grid).Rows(r - 1).IsNewRow
+               Select prefix & vbTab & String.Join(vbTab, From c In cols Select CStr(grid(r, c)))
+    End Function
+
+    Friend Sub AssertEndsInNewRowLine(ByVal ParamArray grids() As C1FlexGrid)
+        For Each grid As C1FlexGrid In grids
+            Assert.True(View(grid).Rows(grid.Rows.Count - 2).IsNewRow)
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Types text into a cell, or picks it from the cell's drop-down, and commits it as Enter does.
     ''' </summary>
     Friend Sub TypeInto(ByVal grid As C1FlexGrid, ByVal row As Integer, ByVal colName As String, ByVal text As String)

@@ -45,19 +45,9 @@ Public Class GateEditorTests
     ''' and airline grids end in the new-row line.
     ''' </summary>
     Private Shared Sub AssertShowsFile(ByVal session As FormSession, ByVal form As frmMain, ByVal file As String)
-        Assert.Equal(session.Lines(file).Skip(1), Shown("TERMINAL", form.fgTerminals).Concat(Shown("GATE", form.fgGates)).Concat(Shown("AIRLINE", form.fgAirlines)))
-        Assert.True(View(form.fgTerminals).Rows(form.fgTerminals.Rows.Count - 2).IsNewRow)
-        Assert.True(View(form.fgAirlines).Rows(form.fgAirlines.Rows.Count - 2).IsNewRow)
+        Assert.Equal(session.Lines(file).Skip(1), Shown(form.fgTerminals, "TERMINAL", 1, 2).Concat(Shown(form.fgGates, "GATE", 1, 2)).Concat(Shown(form.fgAirlines, "AIRLINE", 1, 2)))
+        AssertEndsInNewRowLine(form.fgTerminals, form.fgAirlines)
     End Sub
-
-    ''' <summary>
-    ''' A grid's rows as file lines of the given type, the new-row line left out.
-    ''' </summary>
-    Private Shared Function Shown(ByVal type As String, ByVal grid As C1FlexGrid) As IEnumerable(Of String)
-        Return From r In Enumerable.Range(1, grid.Rows.Count - 1)
-               Where Not View(grid).Rows(r - 1).IsNewRow
-               Select type & vbTab & CStr(grid(r, 1)) & vbTab & CStr(grid(r, 2))
-    End Function
 
     <Fact>
     Public Sub TerminalRenameReachesGatesAirlinesAndDropDowns()

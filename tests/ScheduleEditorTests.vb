@@ -4,6 +4,8 @@ Imports C1.Win.C1FlexGrid
 Public Class ScheduleEditorTests
     Private Const KSNA As String = "Tower\data\KSNA\scripts\KSNA.scd"
     Private Const KORD As String = "Tower\data\KORD\scripts\KORD.scd"
+    ' The columns that a DATA line holds, in its order: all but VIP.
+    Private Shared ReadOnly FIELDS() As Integer = {1, 2, 3, 4, 5, 6, 7, 8, 10}
     Private Const COLUMNS As String = "Airport;Flight;Carrier;Time;Gate;AirplaneType;Painting;Direction;VIP,VIP,Boolean;Flags"
 
     Private Shared Function Tabbed(ByVal ParamArray fields() As String) As String
@@ -69,17 +71,9 @@ Public Class ScheduleEditorTests
     ''' </summary>
     Private Shared Sub AssertShowsFile(ByVal session As FormSession, ByVal form As frmMain, ByVal file As String)
         Assert.Equal(session.Lines(file).Where(Function(line) line.StartsWith("DATA")),
-                     Shown("D", form.fgDataDepartures).Concat(Shown("A", form.fgDataArrivals)))
+                     Shown(form.fgDataDepartures, Tabbed("DATA", "D"), FIELDS).Concat(Shown(form.fgDataArrivals, Tabbed("DATA", "A"), FIELDS)))
+        AssertEndsInNewRowLine(form.fgDataDepartures, form.fgDataArrivals)
     End Sub
-
-    ''' <summary>
-    ''' A grid's data rows as DATA lines of the given type; the grid's last row is its new-row line.
-    ''' </summary>
-    Private Shared Function Shown(ByVal type As String, ByVal grid As C1FlexGrid) As IEnumerable(Of String)
-        Assert.True(View(grid).Rows(grid.Rows.Count - 2).IsNewRow)
-        Return From r In Enumerable.Range(1, grid.Rows.Count - 2)
-               Select Tabbed("DATA", type, String.Join(vbTab, From c In {1, 2, 3, 4, 5, 6, 7, 8, 10} Select CStr(grid(r, c))))
-    End Function
 
     <Fact>
     Public Sub FlightsAreEditedAddedDeletedAndVipSetsFlags()
