@@ -62,6 +62,15 @@ Friend Class FormSession
     End Sub
 
     ''' <summary>
+    ''' Chooses another airport in a form's list and answers its question about unsaved changes.
+    ''' </summary>
+    Public Sub ChooseAirport(ByVal airportList As ComboBox, ByVal airport As String, ByVal answer As String)
+        Reply(answer)
+        airportList.SelectedItem = airport
+        Assert.Equal({"Do you want to save changes before switching to another airport?"}, Messages)
+    End Sub
+
+    ''' <summary>
     ''' With nothing changed, closing the window asks nothing and closes it.
     ''' </summary>
     Public Sub AssertClosesAtOnce(Of TForm As {Form, New})()

@@ -24,6 +24,22 @@ Public Class GateEditorTests
         End Using
     End Sub
 
+    <Theory>
+    <InlineData("Yes", True, "KORD")>
+    <InlineData("No", False, "KORD")>
+    <InlineData("Cancel", False, "KSNA")>
+    Public Sub AirportChoiceWithUnsavedEditsAsks(ByVal answer As String, ByVal saved As Boolean, ByVal shown As String)
+        Using session As New FormSession
+            Dim form = session.Show(Of frmMain)()
+            TypeInto(form.fgAirlines, 1, "Terminal", "T2")
+            session.ChooseAirport(form.cbAirportList, "KORD", answer)
+            Assert.Equal(saved, session.Lines(KSNA).Contains("AIRLINE" & vbTab & "AAL" & vbTab & "T2"))
+            Assert.Equal(shown, form.cbAirportList.SelectedItem)
+            Assert.Equal(shown = "KSNA", form.btnSave.Enabled)
+            If shown = "KORD" Then AssertShowsFile(session, form, KORD) Else Assert.Equal("T2", form.fgAirlines(1, "Terminal"))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub AirportChoiceWithCursorOnNewRowLinesKeepsEveryLineAndSaveWritesThem()
         Using session As New FormSession
@@ -59,8 +75,13 @@ Public Class GateEditorTests
             Assert.Equal("T9", form.fgAirlines(1, "Terminal"))
             Assert.Equal("T9|T2", form.fgGates.Cols("Terminal").ComboList)
 
+            ' A new airline has no terminal yet, and a new terminal row gets its name before its ID.
+            TypeInto(form.fgAirlines, 4, "Airline", "DAL")
+            TypeInto(form.fgTerminals, 3, "TerminalName", "Terminal 3")
             TypeInto(form.fgTerminals, 3, "TerminalID", "T3")
             Assert.Equal("T9|T2|T3", form.fgAirlines.Cols("Terminal").ComboList)
+            Assert.Null(form.fgAirlines(4, "Terminal"))
+            Assert.Equal(6, form.fgAirlines.Rows.Count)
             Assert.True(form.btnSave.Enabled)
         End Using
     End Sub

@@ -38,9 +38,7 @@ Public Class ScheduleEditorTests
         Using session As New FormSession
             Dim form = session.Show(Of frmMain)()
             TypeInto(form.fgDataDepartures, 1, "Time", "08:20")
-            session.Reply(answer)
-            form.cbAirportList.SelectedItem = "KORD"
-            Assert.Equal({"Do you want to save changes before switching to another airport?"}, session.Messages)
+            session.ChooseAirport(form.cbAirportList, "KORD", answer)
             Assert.Equal(saved, session.Lines(KSNA).Any(Function(line) line.Contains(vbTab & "08:20" & vbTab)))
             Assert.Equal(shown, form.cbAirportList.Text)
             Assert.Equal(shown & " weekday traffic", form.mtbScheduleName.Text)

@@ -29,6 +29,7 @@ Public Class frmMain
     ''' </summary>
     Dim prevRow As Integer = -1
     Dim prevCol As Integer = -1
+    Dim sPreviousAirport As String = ""
 
 
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -234,6 +235,18 @@ Public Class frmMain
 
 
         sCurrentAirport = cbAirportList.SelectedItem
+        ' Choosing the loaded airport again, as the Cancel below does, reloads nothing.
+        If sCurrentAirport = sPreviousAirport Then Exit Sub
+        If bIsChanged Then
+            Dim result As MsgBoxResult = MsgBox("Do you want to save changes before switching to another airport?", MsgBoxStyle.YesNoCancel Or MsgBoxStyle.DefaultButton3 Or MsgBoxStyle.Question)
+            ' Cancel, or Yes followed by a failed save, keeps the loaded airport and its edits.
+            If result = MsgBoxResult.Cancel OrElse (result = MsgBoxResult.Yes AndAlso SaveCurrentFile() <> DialogResult.OK) Then
+                cbAirportList.SelectedItem = sPreviousAirport
+                Exit Sub
+            End If
+            bIsChanged = False
+        End If
+        sPreviousAirport = sCurrentAirport
         sFilePath = sDataPath & IIf(sDataPath = "", "", "\") & "Tower\data\" & sCurrentAirport & "\scripts\" & sCurrentAirport & "_terminals.dat"
 
         ' bGridLoading stops GridChanged from recomputing the gate list while the import fills
@@ -345,12 +358,14 @@ Public Class frmMain
             End If
         Next i
 
-        ' Happens when a new Terminal ID is entered in fgTerminals
-        If bFound = False Then arrTerminals.Add(NewTerminalID)
+        ' Happens when a new Terminal ID is entered in fgTerminals; a row without an ID yet adds
+        ' nothing.
+        If bFound = False And NewTerminalID <> "" Then arrTerminals.Add(NewTerminalID)
 
-        ' Grid rows start at 1 so the header row is not rewritten.
+        ' Grid rows start at 1 so the header row is not rewritten. A new terminal, whose old ID is
+        ' empty, renames nothing, so rows without a terminal keep none.
         For j = 1 To fgGates.Rows.Count - 1 Step 1
-            If fgGates.Item(j, "Terminal") = OldTerminalID Then
+            If OldTerminalID <> "" And fgGates.Item(j, "Terminal") = OldTerminalID Then
                 fgGates.Item(j, "Terminal") = NewTerminalID
                 bFound = True
             End If
@@ -358,7 +373,7 @@ Public Class frmMain
 
 
         For k = 1 To fgAirlines.Rows.Count - 1 Step 1
-            If fgAirlines.Item(k, "Terminal") = OldTerminalID Then fgAirlines.Item(k, "Terminal") = NewTerminalID
+            If OldTerminalID <> "" And fgAirlines.Item(k, "Terminal") = OldTerminalID Then fgAirlines.Item(k, "Terminal") = NewTerminalID
         Next k
 
         RefreshTerminalsCombo()
