@@ -189,6 +189,13 @@ Public Class GateEditorTests
     End Sub
 
     <Fact>
+    Public Sub AirlineParserWithoutAListReportsAParseError()
+        Using session As New FormSession
+            Assert.Equal(classAirlinecodesDataParser.statusType.ParseError, New classAirlinecodesDataParser(New frmProgressBar("", "")).ImportAirlinesData("Tower\data\db\airlinecodes.dat", Nothing))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ExportLeavesOutRowsWithAnEmptyCell()
         Using session As New FormSession
             Dim terminals As C1FlexGrid = NewGrid("TerminalID,ID;TerminalName,Name")

@@ -111,4 +111,16 @@ Public Class PaintingEditorTests
             Assert.Equal("Zzz", aircraft.Paintings(1).AirlineCodeICAO)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ParsersWithoutAListReportAParseError()
+        Using session As New FormSession
+            Dim pb As New frmProgressBar("", "")
+            Dim airlineParser As New classAirlinecodesDataParser(pb)
+            Assert.Equal(classAirlinecodesDataParser.statusType.ParseError, airlineParser.ImportAirlinesData("Tower\data\db\airlinecodes.dat", Nothing))
+            Assert.Equal(0, airlineParser.ErrorCount)
+            Assert.Equal("PARSE ERROR! Unknown file format or damaged file!", airlineParser(0))
+            Assert.Equal(classPaintingDataParser.statusType.ParseError, New classPaintingDataParser(pb).ImportPaintingData(PAINTINGS, Nothing, New ArrayList))
+        End Using
+    End Sub
 End Class

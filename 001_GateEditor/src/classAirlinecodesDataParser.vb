@@ -62,7 +62,7 @@ Public Class classAirlinecodesDataParser
                     rec.Callsign = R(3)
                     rec.Language = R(4)
 
-                    arrAirlinesData.Add(rec)
+                    If Not arrAirlinesData Is Nothing Then arrAirlinesData.Add(rec)
                     cl += 1
                 End If
                 j += 1

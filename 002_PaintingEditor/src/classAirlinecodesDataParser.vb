@@ -73,7 +73,8 @@ Public Class classAirlinecodesDataParser
                     curAirlineRec.AirlineName = Split(2)
                     curAirlineRec.Callsign = Split(3)
                     curAirlineRec.Language = Split(4)
-                    arrAirlinesData.Add(curAirlineRec)
+                    ' Without a list the file is still read, and the check below reports it.
+                    If arrAirlinesData IsNot Nothing Then arrAirlinesData.Add(curAirlineRec)
                     ' Counts records added, while j counts lines read.
                     iLineNumber += 1
                 End If

@@ -97,7 +97,7 @@ Public Class classPaintingDataParser
                         If curPaintData.AirlineRecordIndex = -1 Then curPaintData.AirlineCodeICAO = Paintings(k) ' No matching airline found in AirlineData:
                         curPaintingRec.Paintings.Add(curPaintData)
                     Next k
-                    arrPaintingsData.Add(curPaintingRec)
+                    If arrPaintingsData IsNot Nothing Then arrPaintingsData.Add(curPaintingRec)
                     iLineNumber += 1
                 End If
                 j += 1
