@@ -103,6 +103,9 @@ Public Class ScheduleEditorTests
             Assert.False(form.btnSave.Enabled)
             form.mtbScheduleName.Text = "Sunday"
             TypeInto(form.fgDataArrivals, 3, "Flight", "DAL505")
+            ' VIP ticked and unticked on the new-row line leaves a row holding only False.
+            Click(form.fgDataDepartures, 3, "VIP")
+            Click(form.fgDataDepartures, 3, "VIP")
             form.btnSave.PerformClick()
 
             Dim lines() As String = session.Lines(KSNA)
@@ -112,6 +115,7 @@ Public Class ScheduleEditorTests
             Assert.Equal({Tabbed("NAME", "Sunday"), Tabbed("AIRPORT", "KSNA"),
                           Tabbed("DATA", "D", "KLAX", "AAL101", "AAL", "08:15", "A1", "B738", "AAL", "N", ""),
                           Tabbed("DATA", "D", "KSFO", "SWA202", "SWA", "09:40", "B1", "A320", "SWA", "W", "V"),
+                          Tabbed("DATA", "D", "", "", "", "", "", "", "", "", ""),
                           Tabbed("DATA", "A", "KDEN", "UAL303", "UAL", "10:05", "B2", "B738", "UAL", "E", ""),
                           Tabbed("DATA", "A", "KJFK", "AAL404", "AAL", "11:30", "A2", "B744", "AAL", "S", "V"),
                           Tabbed("DATA", "A", "", "DAL505", "", "", "", "", "", "", "")}, lines.Skip(2).ToArray())
@@ -196,6 +200,11 @@ Public Class ScheduleEditorTests
             Assert.Equal(classScheduleDataParser.statusType.ParseError, noAirport.Status)
             Assert.Equal({"PARSE ERROR! Unknown file format or damaged file!"}, noAirport.Errors)
 
+            Dim noTab As New Parsed(session, Tabbed("VERSION", "1"), "NAME")
+            Assert.Equal(classScheduleDataParser.statusType.ParseError, noTab.Status)
+            Assert.Equal({"[KSNA.scd] PARSE ERROR! Unknown file format or damaged file!"}, noTab.Errors)
+            Assert.True(noTab.Departures.Redraw)
+
             Dim dataFirst As New Parsed(session, Tabbed("VERSION", "1"), Tabbed("AIRPORT", "KSNA"), Tabbed("DATA", "D", "a", "b", "c", "d", "e", "f", "g", "N"))
             Assert.Equal({"[KSNA.scd:3] PARSE ERROR! Data record found, but schedule name not defined!"}, dataFirst.Errors)
         End Using
@@ -216,6 +225,8 @@ Public Class ScheduleEditorTests
             Assert.Equal({"[KSNA.scd:5] PARSE ERROR! Schedule name redefinition detected.", "[KSNA.scd:6] PARSE ERROR! Last modification date redefinition detected."}, warned.Errors)
             Assert.Equal("Test", warned.Parser.ScheduleName)
             Assert.Equal("d1", warned.Parser.LastModificationDate)
+            Assert.Equal("Tower\data\KSNA\scripts", warned.Parser.FilePath)
+            Assert.Equal(classScheduleDataParser.statusType.StatusOK, warned.Parser.ImportScheduleData(KSNA, warned.Departures, warned.Arrivals, Nothing, New ArrayList))
         End Using
     End Sub
 

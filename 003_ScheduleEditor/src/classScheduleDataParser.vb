@@ -14,7 +14,7 @@ Public Class classScheduleDataParser
     Private sFileName As String = ""
     ''' <summary>
     ''' Defaults to version 1 so a parser that never imported can still export. ImportScheduleData
-    ''' clears it first.
+    ''' clears it and the other header values first.
     ''' </summary>
     Private sSchemaVersion As String = "1"
     Private sAirportName As String = ""
@@ -36,8 +36,12 @@ Public Class classScheduleDataParser
     Public Function ImportScheduleData(ByVal FileName As String, ByRef fgDepartures As C1FlexGrid, ByRef fgArrivals As C1FlexGrid, ByRef fgLocals As C1FlexGrid, ByRef arrCommandList As ArrayList) As statusType
         sFileName = FileName
         ' Cleared so the first VERSION line is taken as the definition. Any header or data command
-        ' read before it fails as "schema version was not defined".
+        ' read before it fails as "schema version was not defined". The other header values are
+        ' cleared too, so a second import is not taken for a redefinition.
         sSchemaVersion = ""
+        sAirportName = ""
+        sScheduleName = ""
+        sLastModDate = ""
         ' delete data in flex grids
         Call deleteFlexGridRows(fgDepartures)
         Call deleteFlexGridRows(fgArrivals)
@@ -58,6 +62,8 @@ Public Class classScheduleDataParser
         pb.SetProgressBarCurrentValue(0)
 
         Dim sr As New IO.StreamReader(fsIn)
+        ' Any exception while reading, such as a header line without a tab, ends as a parse error.
+        On Error GoTo readError
         If (Not fsIn Is Nothing) Then
             ' One-based line number for messages. It counts every line read, including comments
             ' and blank lines.
@@ -72,7 +78,7 @@ Public Class classScheduleDataParser
                 System.Console.WriteLine(currentLine)
                 Dim fields As String() = currentLine.Split(Chr(9)) ' tab separated
                 Dim i As Integer
-                For i = 0 To UBound(fields) - 1
+                For i = 0 To UBound(fields)
                     fields(i) = Trim(fields(i))
                 Next i
                 ' process command 
@@ -272,6 +278,8 @@ Public Class classScheduleDataParser
             Return statusType.ParseError
         End If
         Return statusType.StatusOK
+readError:
+        appendToErrorStrings("[" & fileHeader & "] PARSE ERROR! Unknown file format or damaged file!")
 ' Error exit. It closes the reader and stream and restores repainting on the two grids.
 parseError:
         sr.Close()
@@ -321,7 +329,9 @@ parseError:
                             For Y = 1 To target.Cols.Count - 1
                                 ' bIsEmpty becomes True as soon as any cell past column 0 has
                                 ' text. Only such rows are written.
-                                If (target(X, Y) <> "") Then
+                                ' CStr makes the VIP check box's value text, so it compares
+                                ' with "" like the other cells.
+                                If (CStr(target(X, Y)) <> "") Then
                                     bIsEmpty = True
                                     Exit For
                                 End If
@@ -395,8 +405,8 @@ parseError:
             Dim fnParts() As String = sFileName.Split(Chr(92))
             Dim path As String = ""
             Dim i As Integer
-            For i = 0 To fnParts.Length - 1
-                path = CStr(IIf(i > 0, Chr(92), "")) & fnParts(i)
+            For i = 0 To fnParts.Length - 2
+                path = path & CStr(IIf(i > 0, Chr(92), "")) & fnParts(i)
             Next
             Return path
         End Get
