@@ -13,7 +13,7 @@ Public Class classAirlinecodesDataParser
     Private errorStrings(0) As String
     Private pb As frmProgressBar
 
-    'Konstruktori asettaa lompakkrkkelle viittauksen edistymispalkkiin
+    ' The constructor keeps a reference to the progress bar form.
     Public Sub New(ByRef pb As frmProgressBar)
         Me.pb = pb
     End Sub
@@ -26,18 +26,14 @@ Public Class classAirlinecodesDataParser
     Public Function ImportAirlinesData(ByVal FileName As String, ByRef arrAirlinesData As ArrayList) As statusType
         sFileName = FileName
         If Not arrAirlinesData Is Nothing Then arrAirlinesData.Clear()
-        Dim s As String = FileNameBase
         Dim fs As New System.IO.FileStream(FileName, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
         pb.SetProgressBarMinValue(0)
         ' Progress is counted in bytes of the file; a file over Integer.MaxValue bytes makes this
         ' conversion throw.
         pb.SetProgressBarMaxValue(CType(fs.Length, Integer))
         pb.SetProgressBarCurrentValue(0)
-        Dim cl As Integer
         Dim sr As New System.IO.StreamReader(fs)
-        cl = 1
         If Not fs Is Nothing Then
-            Dim j As Integer = 1
             While sr.Peek() > -1
                 ' The StreamReader reads ahead in blocks, so this position jumps by whole buffers
                 ' and can reach the maximum before the last lines are parsed.
@@ -46,26 +42,24 @@ Public Class classAirlinecodesDataParser
                 System.Windows.Forms.Application.DoEvents()
                 Dim ln As String = sr.ReadLine()
                 Console.WriteLine(ln)
-                Dim R() As String = ln.Split(Chr(9))
+                Dim fields() As String = ln.Split(ControlChars.Tab)
                 Dim i As Integer
-                For i = 0 To UBound(R)
-                    R(i) = Trim(R(i))
+                For i = 0 To UBound(fields)
+                    fields(i) = Trim(fields(i))
                 Next i
                 ' A line needs at least five tab-separated fields and a non-empty IATA code; other
                 ' lines are skipped silently and extra fields are ignored.
                 ' "XX<tab>XXX<tab>Name<tab>CALL<tab>fi" gives one record.
-                If R(0) <> "" And UBound(R) >= 4 Then
+                If fields(0) <> "" And UBound(fields) >= 4 Then
                     Dim rec As New classAirlineRec
-                    rec.IATA = R(0)
-                    rec.ICAO = R(1)
-                    rec.AirlineName = R(2)
-                    rec.Callsign = R(3)
-                    rec.Language = R(4)
+                    rec.IATA = fields(0)
+                    rec.ICAO = fields(1)
+                    rec.AirlineName = fields(2)
+                    rec.Callsign = fields(3)
+                    rec.Language = fields(4)
 
                     If Not arrAirlinesData Is Nothing Then arrAirlinesData.Add(rec)
-                    cl += 1
                 End If
-                j += 1
             End While
             sr.Close()
             fs.Close()
@@ -93,8 +87,8 @@ Public Class classAirlinecodesDataParser
     ''' </summary>
     Public ReadOnly Property FileNameBase() As String
         Get
-            Dim R() As String = sFileName.Split("\")
-            Return R(UBound(R))
+            Dim fnParts() As String = sFileName.Split("\")
+            Return fnParts(UBound(fnParts))
         End Get
     End Property
     ''' <summary>
@@ -102,10 +96,10 @@ Public Class classAirlinecodesDataParser
     ''' </summary>
     Public ReadOnly Property FilePath() As String
         Get
-            Dim z() As String = sFileName.Split("\")
+            Dim fnParts() As String = sFileName.Split("\")
             Dim s As String = ""
-            For i As Integer = 0 To CInt(z.Length) - 2
-                s = s & IIf(i > 0, "\", "") & z(i)
+            For i As Integer = 0 To fnParts.Length - 2
+                s = s & IIf(i > 0, "\", "") & fnParts(i)
             Next
             Return s
         End Get

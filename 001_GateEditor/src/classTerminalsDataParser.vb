@@ -7,7 +7,7 @@ Public Class classTerminalsDataParser
     Private errorStrings(0) As String
     Private pb As frmProgressBar
 
-    'Konstruktori asettaa lompakkrkkelle viittauksen edistymispalkkiin
+    ' The constructor keeps a reference to the progress bar form.
     Public Sub New(ByRef pb As frmProgressBar)
         Me.pb = pb
     End Sub
@@ -19,13 +19,9 @@ Public Class classTerminalsDataParser
     End Enum
     Public Function ImportTerminalsData(ByVal FileName As String, ByRef fgTerminals As C1.Win.C1FlexGrid.C1FlexGrid, ByRef fgGates As C1.Win.C1FlexGrid.C1FlexGrid, ByRef fgAirlines As C1.Win.C1FlexGrid.C1FlexGrid, ByRef arrGates As ArrayList, ByRef arrTerminals As ArrayList) As statusType
         sFileName = FileName
-        Dim S As String = FileNameBase
-
         Dim fs As IO.FileStream
-        Dim cl, rc, rm As Integer
-        Dim curr_Terminal As Integer = 1
+        Dim rc As Integer
         Dim curr_Gate As Integer = 1
-        Dim curr_Airline As Integer = 1
 
         ' The grids keep only header row 0, so data rows start at index 1 throughout this class.
         deleteFlexGridRows(fgTerminals)
@@ -40,37 +36,36 @@ Public Class classTerminalsDataParser
         pb.SetProgressBarMaxValue(CType(fs.Length, Integer))
         pb.SetProgressBarCurrentValue(0)
         Dim sr As New System.IO.StreamReader(fs)
-        cl = 1
         If Not fs Is Nothing Then
-            Dim j As Integer = 1
+            Dim j As Integer
             While sr.Peek() > -1
                 pb.SetProgressBarCurrentValue(CType(fs.Position, Integer))
                 System.Windows.Forms.Application.DoEvents()
                 Dim ln As String = sr.ReadLine()
                 Console.WriteLine(ln)
-                Dim R() As String = ln.Split(Chr(9))
+                Dim fields() As String = ln.Split(ControlChars.Tab)
                 Dim i As Integer
-                For i = 0 To UBound(R)
-                    R(i) = Trim(R(i))
+                For i = 0 To UBound(fields)
+                    fields(i) = Trim(fields(i))
                 Next i
                 ' Lines with fewer than three fields or an empty type are skipped; an unknown type
                 ' passes this test but adds nothing.
-                If R(0) <> "" And UBound(R) >= 2 Then
-                    Select Case R(0)
+                If fields(0) <> "" And UBound(fields) >= 2 Then
+                    Select Case fields(0)
                         Case "TERMINAL"
                             fgTerminals.Rows.Add()
-                            fgTerminals.Item(fgTerminals.Rows.Count - 1, "TerminalID") = R(1)
-                            fgTerminals.Item(fgTerminals.Rows.Count - 1, "TerminalName") = R(2)
-                            Dim Ftrm As Boolean = False
+                            fgTerminals.Item(fgTerminals.Rows.Count - 1, "TerminalID") = fields(1)
+                            fgTerminals.Item(fgTerminals.Rows.Count - 1, "TerminalName") = fields(2)
+                            Dim bTerminalFound As Boolean = False
                             ' A terminal ID listed twice gets two grid rows but only one entry in
                             ' arrTerminals.
                             For j = 0 To arrTerminals.Count - 1
-                                If arrTerminals(j) = R(1) Then
-                                    Ftrm = True
+                                If arrTerminals(j) = fields(1) Then
+                                    bTerminalFound = True
                                     Exit For
                                 End If
                             Next
-                            If Not Ftrm Then arrTerminals.Add(R(1))
+                            If Not bTerminalFound Then arrTerminals.Add(fields(1))
                         Case "GATE"
                             rc = fgGates.Rows.Count
                             ' Gates go to row curr_Gate, and rows are added until that row exists;
@@ -79,35 +74,28 @@ Public Class classTerminalsDataParser
                                 fgGates.Rows.Add()
                             End While
                             curr_Gate += 1
-                            fgGates.Item(curr_Gate - 1, "Gate") = R(1)
+                            fgGates.Item(curr_Gate - 1, "Gate") = fields(1)
                             If fgGates.Rows.Count < rc Then
                                 fgGates.Rows.Add()
-                                fgGates.Item(curr_Gate - 1, "Gate") = R(1)
+                                fgGates.Item(curr_Gate - 1, "Gate") = fields(1)
                             End If
-                            fgGates.Item(curr_Gate - 1, "Terminal") = R(2)
+                            fgGates.Item(curr_Gate - 1, "Terminal") = fields(2)
 
-                            'Tarkistus onko kyseisen yksikkn tiedot jo jossain rivill
-                            Dim Fgt As Boolean = False
+                            Dim bGateFound As Boolean = False
                             ' arrGates holds each gate ID once, in the order it was first seen.
                             For j = 0 To arrGates.Count - 1
-                                If arrGates(j) = R(1) Then
-                                    Fgt = True
+                                If arrGates(j) = fields(1) Then
+                                    bGateFound = True
                                     Exit For
                                 End If
                             Next
-                            If Not Fgt Then arrGates.Add(R(1))
+                            If Not bGateFound Then arrGates.Add(fields(1))
                         Case "AIRLINE"
                             fgAirlines.Rows.Add()
-                            fgAirlines.Item(fgAirlines.Rows.Count - 1, "Airline") = R(1)
-                            fgAirlines.Item(fgAirlines.Rows.Count - 1, "Terminal") = R(2)
+                            fgAirlines.Item(fgAirlines.Rows.Count - 1, "Airline") = fields(1)
+                            fgAirlines.Item(fgAirlines.Rows.Count - 1, "Terminal") = fields(2)
                     End Select
-
-                    Dim TK() As String = R(2).Split("|")
-
-
-                    cl += 1
                 End If
-                j += 1
             End While
             sr.Close()
             fs.Close()
@@ -130,24 +118,17 @@ Public Class classTerminalsDataParser
             For i = 1 To fgTerminals.Rows.Count - 1
                 ' An unset cell compares equal to "" here, so blank cells count as missing.
                 If fgTerminals.Item(i, "TerminalID") <> "" And fgTerminals.Item(i, "TerminalName") <> "" Then
-                    Dim s As String = ""
-                    s = "TERMINAL" & Chr(9) & fgTerminals.Item(i, "TerminalID") & Chr(9) & fgTerminals.Item(i, "TerminalName")
-                    sw.WriteLine(s)
+                    sw.WriteLine("TERMINAL" & vbTab & fgTerminals.Item(i, "TerminalID") & vbTab & fgTerminals.Item(i, "TerminalName"))
                 End If
             Next
-            Dim I1 As Integer
-            For I1 = 1 To fgGates.Rows.Count - 1
-                If fgGates.Item(I1, "Gate") <> "" And fgGates.Item(I1, "Terminal") <> "" Then
-                    Dim s As String = ""
-                    s = "GATE" & Chr(9) & fgGates.Item(I1, "Gate") & Chr(9) & fgGates.Item(I1, "Terminal")
-                    sw.WriteLine(s)
+            For i = 1 To fgGates.Rows.Count - 1
+                If fgGates.Item(i, "Gate") <> "" And fgGates.Item(i, "Terminal") <> "" Then
+                    sw.WriteLine("GATE" & vbTab & fgGates.Item(i, "Gate") & vbTab & fgGates.Item(i, "Terminal"))
                 End If
             Next
-            For I1 = 1 To fgAirlines.Rows.Count - 1
-                If fgAirlines.Item(I1, "Airline") <> "" And fgAirlines.Item(I1, "Terminal") <> "" Then
-                    Dim s As String = ""
-                    s = "AIRLINE" & Chr(9) & fgAirlines.Item(I1, "Airline") & Chr(9) & fgAirlines.Item(I1, "Terminal")
-                    sw.WriteLine(s)
+            For i = 1 To fgAirlines.Rows.Count - 1
+                If fgAirlines.Item(i, "Airline") <> "" And fgAirlines.Item(i, "Terminal") <> "" Then
+                    sw.WriteLine("AIRLINE" & vbTab & fgAirlines.Item(i, "Airline") & vbTab & fgAirlines.Item(i, "Terminal"))
                 End If
             Next
             ExportTerminalsData = statusType.StatusOK
@@ -191,16 +172,16 @@ Public Class classTerminalsDataParser
     End Property
     Public ReadOnly Property FileNameBase() As String
         Get
-            Dim R() As String = sFileName.Split("\")
-            Return R(UBound(R))
+            Dim fnParts() As String = sFileName.Split("\")
+            Return fnParts(UBound(fnParts))
         End Get
     End Property
     Public ReadOnly Property FilePath() As String
         Get
-            Dim z() As String = sFileName.Split("\")
+            Dim fnParts() As String = sFileName.Split("\")
             Dim s As String = ""
-            For i As Integer = 0 To CInt(z.Length) - 2
-                s = s & IIf(i > 0, "\", "") & z(i)
+            For i As Integer = 0 To fnParts.Length - 2
+                s = s & IIf(i > 0, "\", "") & fnParts(i)
             Next
             Return s
         End Get

@@ -34,7 +34,7 @@ Public Class frmMain
 
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim workingPath, sFilePath As String
-        Dim arr() As String
+        Dim arrDir() As String
         Dim i As Integer
         Dim delimiter As Char() = New Char(0) {"\"c}
 
@@ -59,12 +59,12 @@ Public Class frmMain
 
         workingPath = Application.ExecutablePath()
 
-        arr = workingPath.Split(delimiter)
+        arrDir = workingPath.Split(delimiter)
         ' This keeps all parts but the last two, stepping two folders up from the executable.
         ' Example: "C:\Game\Editor\bin\GateEditor.exe" gives "C:\Game\Editor". With only two
         ' parts, e.g. "C:\GateEditor.exe", just the file name is dropped, giving "C:".
-        For i = 0 To IIf(UBound(arr, 1) - 2 >= 0, UBound(arr, 1) - 2, UBound(arr, 1) - 1) Step 1
-            sDataPath = sDataPath & IIf(i = 0, "", "\") & arr(i)
+        For i = 0 To IIf(UBound(arrDir, 1) - 2 >= 0, UBound(arrDir, 1) - 2, UBound(arrDir, 1) - 1) Step 1
+            sDataPath = sDataPath & IIf(i = 0, "", "\") & arrDir(i)
         Next
 
 
@@ -90,7 +90,7 @@ Public Class frmMain
 
 
         cbAirportList.Items.Clear()
-        For i = 0 To 4 Step 1
+        For i = 0 To arrAirportsCount Step 1
             cbAirportList.Items.Add(arrAirports(i).ToString)
         Next
         ' Selecting index 0 raises SelectedIndexChanged, which loads the first airport. The
@@ -314,7 +314,7 @@ Public Class frmMain
     Sub RefreshAvailableGatesCombo()
         Dim sPool As String
         Dim i, j As Integer
-        Dim bFound As Object
+        Dim bFound As Boolean
 
 
         sPool = ""
@@ -410,39 +410,37 @@ Public Class frmMain
 
 
         ' The last row is the add-new row, which has nothing to check yet.
-        If CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).Row = CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).Rows.Count - 1 Then
+        If fgGates.Row = fgGates.Rows.Count - 1 Then
             'Row is current last stub row
             Exit Sub
         Else
 
-            If CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).Row > 0 And CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).Row <> prevRow Then
+            If fgGates.Row > 0 And fgGates.Row <> prevRow Then
                 RefreshAvailableGatesCombo()
 
             End If
 
             ' The row being left is checked only when a previous data cell exists and the row
             ' actually changed.
-            If prevRow > 0 And prevCol > 0 And prevRow <> CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).Row Then
+            If prevRow > 0 And prevCol > 0 And prevRow <> fgGates.Row Then
 
                 ' Check for empty Gate Name
-                If CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).AllowAddNew And CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).Row >= CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).Rows.Count - 2 Then
+                If fgGates.AllowAddNew And fgGates.Row >= fgGates.Rows.Count - 2 Then
 
                 Else
 
-                    If CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).Item(prevRow, "Gate") = "" Then
-                        Dim s As String = ""
-                        MsgBox("Please choose a gate from the list to continue!" + s, MsgBoxStyle.Exclamation)
+                    If fgGates.Item(prevRow, "Gate") = "" Then
+                        MsgBox("Please choose a gate from the list to continue!", MsgBoxStyle.Exclamation)
                         ' This puts the cursor back on the incomplete row so its gate can be
                         ' chosen.
-                        CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).Row = prevRow
-                        CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).Col = prevCol
+                        fgGates.Row = prevRow
+                        fgGates.Col = prevCol
                     End If
 
-                    If CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).Item(prevRow, "Terminal") = "" Then
-                        Dim s As String = ""
-                        MsgBox("Please choose a terminal from the list to continue!" + s, MsgBoxStyle.Exclamation)
-                        CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).Row = prevRow
-                        CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).Col = prevCol
+                    If fgGates.Item(prevRow, "Terminal") = "" Then
+                        MsgBox("Please choose a terminal from the list to continue!", MsgBoxStyle.Exclamation)
+                        fgGates.Row = prevRow
+                        fgGates.Col = prevCol
                     End If
 
                 End If
@@ -455,8 +453,8 @@ Public Class frmMain
 
         ' The position is recorded after any move back, so the next change compares against where
         ' the cursor really is.
-        prevRow = CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).Row
-        prevCol = CType(sender, C1.Win.C1FlexGrid.C1FlexGrid).Col
+        prevRow = fgGates.Row
+        prevCol = fgGates.Col
     End Sub
 
 
@@ -486,18 +484,17 @@ Public Class frmMain
                 RefreshTerminalIDs(editedTerminalID, fgTerminals.Item(e.Row, e.Col))
             End If
         Else
-            ' Editing another column passes column 1 as both the old and the new ID. Nothing is
-            ' renamed, but an ID new to arrTerminals is added and the combos are rebuilt.
-            RefreshTerminalIDs(editedTerminalID, fgTerminals.Item(e.Row, 1))
+            ' Editing another column passes the row's terminal ID as both the old and the new ID.
+            ' Nothing is renamed, but an ID new to arrTerminals is added and the combos are rebuilt.
+            RefreshTerminalIDs(editedTerminalID, fgTerminals.Item(e.Row, "TerminalID"))
         End If
         bIsChanged = True
         btnSave.Enabled = True
     End Sub
 
     Private Sub fgTerminals_BeforeEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles fgTerminals.BeforeEdit
-        ' Column 1 holds the terminal ID. It is read before the edit so AfterEdit has the old
-        ' value.
-        editedTerminalID = fgTerminals.Item(e.Row, 1)
+        ' The terminal ID is read before the edit so AfterEdit has the old value.
+        editedTerminalID = fgTerminals.Item(e.Row, "TerminalID")
     End Sub
 
     Private Sub fgTerminals_ValidateEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.ValidateEditEventArgs) Handles fgTerminals.ValidateEdit
