@@ -20,18 +20,13 @@ Public Class classAirlinecodesDataParser
         Dim curFileStream As FileStream
         Dim curStreamReader As StreamReader
         Dim line As String
-        Dim iLineNumber As Integer
         Dim i As Integer
-        Dim j As Integer
-        Dim currentLine As String
-        Dim Split() As String
+        Dim fields() As String
         Dim curAirlineRec As classAirlineRec
-        Dim sFileNameBase As String
 
         sFileName = FileName
         ' The list is cleared in place, so the caller's list is refilled rather than appended to.
         If arrAirlinesData IsNot Nothing Then arrAirlinesData.Clear()
-        sFileNameBase = Me.FileNameBase
 
         curFileStream = New FileStream(FileName, FileMode.Open, FileAccess.Read, FileShare.Read)
         pb.SetProgressBarMinValue(0)
@@ -41,9 +36,7 @@ Public Class classAirlinecodesDataParser
         pb.SetProgressBarCurrentValue(0)
 
         curStreamReader = New StreamReader(curFileStream)
-        iLineNumber = 1
         If Not curFileStream Is Nothing Then
-            j = 1
             While curStreamReader.Peek > -1
                 ' Aggiorno posizione ProgressBar
                 pb.SetProgressBarCurrentValue(curFileStream.Position)
@@ -55,30 +48,27 @@ Public Class classAirlinecodesDataParser
                 Console.WriteLine(line)
 
                 ' Parse Line for current rec
-                Split = line.Split(ControlChars.Tab)
+                fields = line.Split(ControlChars.Tab)
 
                 ' Trimming values
-                For i = 0 To UBound(Split)
-                    Split(i) = Trim(Split(i))
+                For i = 0 To UBound(fields)
+                    fields(i) = Trim(fields(i))
                 Next i
 
                 ' Add valid records 
-                If Split(0) <> "" And UBound(Split) >= 4 Then
+                If fields(0) <> "" And UBound(fields) >= 4 Then
                     ' Only lines whose first field is non-empty and that have at least five fields
                     ' become records. Other lines are skipped without an error, and fields past
                     ' the fifth are ignored.
                     curAirlineRec = New classAirlineRec
-                    curAirlineRec.IATA = Split(0)
-                    curAirlineRec.ICAO = Split(1)
-                    curAirlineRec.AirlineName = Split(2)
-                    curAirlineRec.Callsign = Split(3)
-                    curAirlineRec.Language = Split(4)
+                    curAirlineRec.IATA = fields(0)
+                    curAirlineRec.ICAO = fields(1)
+                    curAirlineRec.AirlineName = fields(2)
+                    curAirlineRec.Callsign = fields(3)
+                    curAirlineRec.Language = fields(4)
                     ' Without a list the file is still read, and the check below reports it.
                     If arrAirlinesData IsNot Nothing Then arrAirlinesData.Add(curAirlineRec)
-                    ' Counts records added, while j counts lines read.
-                    iLineNumber += 1
                 End If
-                j += 1
             End While
             curStreamReader.Close()
             curFileStream.Close()

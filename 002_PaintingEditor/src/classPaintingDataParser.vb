@@ -24,19 +24,14 @@ Public Class classPaintingDataParser
         Dim curFileStream As FileStream
         Dim curStreamReader As StreamReader
         Dim line As String
-        Dim iLineNumber As Integer
         Dim i As Integer
-        Dim currentLine As String
-        Dim Split() As String
+        Dim fields() As String
         Dim Paintings() As String
         Dim curPaintingRec As classPaintingRec
         Dim curPaintData As classPaintData
-        Dim j As Integer
         Dim k As Integer
-        Dim sFileNameBase As String
 
         sFileName = FileName
-        sFileNameBase = Me.FileNameBase
 
         If arrPaintingsData IsNot Nothing Then arrPaintingsData.Clear()
 
@@ -46,9 +41,7 @@ Public Class classPaintingDataParser
         pb.SetProgressBarCurrentValue(0)
 
         curStreamReader = New StreamReader(curFileStream)
-        iLineNumber = 1
         If Not curFileStream Is Nothing Then
-            j = 1
             While curStreamReader.Peek > -1
                 ' Aggiorno posizione ProgressBar
                 pb.SetProgressBarCurrentValue(curFileStream.Position)
@@ -58,22 +51,22 @@ Public Class classPaintingDataParser
                 Console.WriteLine(line)
 
                 ' Parse Line for current rec
-                Split = line.Split(ControlChars.Tab)
+                fields = line.Split(ControlChars.Tab)
 
                 ' Trimming values
-                For i = 0 To UBound(Split)
-                    Split(i) = Trim(Split(i))
+                For i = 0 To UBound(fields)
+                    fields(i) = Trim(fields(i))
                 Next i
 
                 ' Add valid records 
-                If Split(0) <> "" And UBound(Split) >= 2 Then
+                If fields(0) <> "" And UBound(fields) >= 2 Then
                     ' The line needs at least three fields. An empty third field still yields one
                     ' livery with an empty code.
-                    Paintings = Split(2).Split("|")
+                    Paintings = fields(2).Split("|")
 
                     curPaintingRec = New classPaintingRec()
-                    curPaintingRec.AirplaneCode = Split(0)
-                    curPaintingRec.AirplaneName = Split(1)
+                    curPaintingRec.AirplaneCode = fields(0)
+                    curPaintingRec.AirplaneName = fields(1)
 
                     ' Add One Painting Record
                     For k = 0 To UBound(Paintings)
@@ -98,9 +91,7 @@ Public Class classPaintingDataParser
                         curPaintingRec.Paintings.Add(curPaintData)
                     Next k
                     If arrPaintingsData IsNot Nothing Then arrPaintingsData.Add(curPaintingRec)
-                    iLineNumber += 1
                 End If
-                j += 1
             End While
             curStreamReader.Close()
             curFileStream.Close()

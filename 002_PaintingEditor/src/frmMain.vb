@@ -29,9 +29,9 @@ Public Class frmMain
         ' The data folder is two levels above the executable. For C:\Game\Editor\app.exe the loop
         ' keeps "C:" and "Game", giving C:\Game\Tower\data\db\... If the path has a single
         ' segment, the loop runs zero times and the relative path Tower\data\db\... is used.
-        Dim [each]() As String = Application.ExecutablePath.Split("\"c)
-        For i As Integer = 0 To IIf(UBound([each]) - 2 >= 0, UBound([each]) - 2, UBound([each]) - 1)
-            sCurrentPath = sCurrentPath & IIf(i = 0, "", "\") & [each](i)
+        Dim arrDir() As String = Application.ExecutablePath.Split("\"c)
+        For i As Integer = 0 To IIf(UBound(arrDir) - 2 >= 0, UBound(arrDir) - 2, UBound(arrDir) - 1)
+            sCurrentPath = sCurrentPath & IIf(i = 0, "", "\") & arrDir(i)
         Next
         sAirlinesDataFilename = sCurrentPath & IIf(sCurrentPath = "", "", "\") & "Tower\data\db\airlinecodes.dat"
         sPaintingsDataFilename = sCurrentPath & IIf(sCurrentPath = "", "", "\") & "Tower\data\db\paintings.dat"
@@ -62,17 +62,15 @@ Public Class frmMain
     Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
         If Not bIsWorkInProgress Then
             If bIsChanged Then
-                ' AbortRetryIgnore (2) Or OkCancel (1) makes 3, the Yes/No/Cancel button set.
-                ' Cancel is the default button, and the results are 2 = Cancel, 6 = Yes, 7 = No.
-                Dim rsp As MsgBoxResult = MsgBox("Do you want to save changes before exit?", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.OkCancel Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton3)
-                If rsp = 2 Then 'cancel
+                Dim rsp As MsgBoxResult = MsgBox("Do you want to save changes before exit?", MsgBoxStyle.YesNoCancel Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton3)
+                If rsp = MsgBoxResult.Cancel Then
                     Exit Sub
-                ElseIf rsp = 6 Then 'Yes
+                ElseIf rsp = MsgBoxResult.Yes Then
                     ' If the save fails, the program stays open so the edits are not lost.
                     If Me.SaveCurrentFile() = Windows.Forms.DialogResult.OK Then
                         Application.Exit()
                     End If
-                ElseIf rsp = 7 Then 'No
+                ElseIf rsp = MsgBoxResult.No Then
                     ' The edits are dropped, so the closing that Application.Exit raises does not ask again.
                     bIsChanged = False
                     Application.Exit()
@@ -85,15 +83,15 @@ Public Class frmMain
     Private Sub frmMain_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If Not bIsWorkInProgress Then
             If bIsChanged Then
-                Dim rsp As MsgBoxResult = MsgBox("Do you want to save changes before exit?", MsgBoxStyle.AbortRetryIgnore Or MsgBoxStyle.OkCancel Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton3)
-                If rsp = 2 Then 'cancel
+                Dim rsp As MsgBoxResult = MsgBox("Do you want to save changes before exit?", MsgBoxStyle.YesNoCancel Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton3)
+                If rsp = MsgBoxResult.Cancel Then
                     e.Cancel = True
                     Exit Sub
-                ElseIf rsp = 6 Then 'Yes
+                ElseIf rsp = MsgBoxResult.Yes Then
                     If Me.SaveCurrentFile() = Windows.Forms.DialogResult.OK Then
                         Exit Sub
                     End If
-                ElseIf rsp = 7 Then 'No
+                ElseIf rsp = MsgBoxResult.No Then
                     Exit Sub
                 End If
             Else
@@ -160,19 +158,19 @@ Public Class frmMain
             If DirectCast(DirectCast(cbAirplane.SelectedItem, classPaintingRec).Paintings(idx), classPaintData).AirlineCodeICAO = DirectCast(cbPaintings.SelectedItem, classPaintData).AirlineCodeICAO Then
                 ' The index is saved before removal, because removing the item changes the
                 ' selection.
-                Dim bIdx As Integer = cbPaintings.SelectedIndex
+                Dim iSelectedIndex As Integer = cbPaintings.SelectedIndex
                 DirectCast(cbAirplane.SelectedItem, classPaintingRec).Paintings.RemoveAt(idx)
                 cbPaintings.Items.RemoveAt(cbPaintings.SelectedIndex)
                 ' The same position stays selected, or the last item if the removed one was last.
                 ' For example, with 3 items, deleting index 2 selects index 1.
-                If bIdx > (cbPaintings.Items.Count - 1) Then
+                If iSelectedIndex > (cbPaintings.Items.Count - 1) Then
                     If cbPaintings.Items.Count = 0 Then
                         cbPaintings.SelectedIndex = -1
                     Else
                         cbPaintings.SelectedIndex = (cbPaintings.Items.Count - 1)
                     End If
                 Else
-                    cbPaintings.SelectedIndex = bIdx
+                    cbPaintings.SelectedIndex = iSelectedIndex
                 End If
                 bIsChanged = True
                 btnSave.Enabled = True
