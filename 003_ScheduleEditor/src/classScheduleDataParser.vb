@@ -76,7 +76,7 @@ Public Class classScheduleDataParser
                 Dim currentLine As String = sr.ReadLine
                 ' handle it
                 System.Console.WriteLine(currentLine)
-                Dim fields As String() = currentLine.Split(Chr(9)) ' tab separated
+                Dim fields As String() = currentLine.Split(ControlChars.Tab)
                 Dim i As Integer
                 For i = 0 To UBound(fields)
                     fields(i) = Trim(fields(i))
@@ -202,7 +202,7 @@ Public Class classScheduleDataParser
                                 ' string is stored unchanged.
                                 If (fields.Length >= 11) Then
                                     Flags = fields(10)
-                                    sFlags = Flags.Split(Chr(124))
+                                    sFlags = Flags.Split("|")
                                     For l = 0 To (sFlags.Length - 1)
                                         If (sFlags(l) = "V") Then
                                             VIP = True
@@ -289,22 +289,22 @@ parseError:
         Return statusType.ParseError
     End Function
     Public Function ExportScheduleData(ByVal FileName As String, ByRef fgDepartures As C1FlexGrid, ByRef fgArrivals As C1FlexGrid, ByRef fgLocals As C1FlexGrid) As statusType
-        Dim sr As statusType = statusType.SaveFailed
+        Dim retVal As statusType = statusType.SaveFailed
         ' FileMode.Create empties an existing file at once. With an unsupported version, the file
         ' keeps only the VERSION line.
         Dim fsOut As New IO.FileStream(FileName, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.None)
         If (Not fsOut Is Nothing) Then
             Dim swOut As New IO.StreamWriter(fsOut)
             ' VERSION is written before the version switch, so it appears for every version.
-            swOut.WriteLine(SCD_VERSION_ID & ChrW(9) & sSchemaVersion)
+            swOut.WriteLine(SCD_VERSION_ID & vbTab & sSchemaVersion)
             Select Case (sSchemaVersion)
                 Case "1"
                     ' The modification date is replaced with the save time on every export, as
                     ' year.month.day and a 24-hour time.
                     sLastModDate = Format(Date.Now, "yyyy.MM.dd HH:mm:ss")
-                    swOut.WriteLine(SCD_LAST_MODIFICATION_DATE_ID & ChrW(9) & sLastModDate)
-                    swOut.WriteLine(SCD_SCHEDULENAME_ID & ChrW(9) & sScheduleName)
-                    swOut.WriteLine(SCD_AIRPORT_ID & ChrW(9) & sAirportName)
+                    swOut.WriteLine(SCD_LAST_MODIFICATION_DATE_ID & vbTab & sLastModDate)
+                    swOut.WriteLine(SCD_SCHEDULENAME_ID & vbTab & sScheduleName)
+                    swOut.WriteLine(SCD_AIRPORT_ID & vbTab & sAirportName)
                     Dim flexTypes(2) As Object
                     flexTypes(0) = "D"
                     flexTypes(1) = "A"
@@ -325,37 +325,37 @@ parseError:
                         ' Row 0 holds the column headers. Data starts at row 1 and column 1.
                         For X = 1 To target.Rows.Count - 1
                             ' write only if nonempty data line
-                            Dim bIsEmpty As Boolean = False
+                            Dim bHasData As Boolean = False
                             For Y = 1 To target.Cols.Count - 1
-                                ' bIsEmpty becomes True as soon as any cell past column 0 has
+                                ' bHasData becomes True as soon as any cell past column 0 has
                                 ' text. Only such rows are written.
                                 ' CStr makes the VIP check box's value text, so it compares
                                 ' with "" like the other cells.
                                 If (CStr(target(X, Y)) <> "") Then
-                                    bIsEmpty = True
+                                    bHasData = True
                                     Exit For
                                 End If
                             Next
                             ' print only nonempty data lines
-                            If (bIsEmpty) Then
+                            If (bHasData) Then
                                 ' The order must match the field indices read on import: 2
                                 ' Airport, 3 Flight, 4 Carrier, 5 Time, 6 Gate, 7 AirplaneType, 8
                                 ' Painting, 9 Direction, 10 Flags. Flags is always written, even
                                 ' when empty.
-                                swOut.WriteLine("DATA" & ChrW(9) & flexTypes(i) & ChrW(9) & target(X, "Airport") & ChrW(9) & target(X, "Flight") & ChrW(9) & target(X, "Carrier") & ChrW(9) & target(X, "Time") & ChrW(9) & target(X, "Gate") & ChrW(9) & target(X, "AirplaneType") & ChrW(9) & target(X, "Painting") & ChrW(9) & target(X, "Direction") & ChrW(9) & target(X, "Flags"))
+                                swOut.WriteLine("DATA" & vbTab & flexTypes(i) & vbTab & target(X, "Airport") & vbTab & target(X, "Flight") & vbTab & target(X, "Carrier") & vbTab & target(X, "Time") & vbTab & target(X, "Gate") & vbTab & target(X, "AirplaneType") & vbTab & target(X, "Painting") & vbTab & target(X, "Direction") & vbTab & target(X, "Flags"))
                             End If
                         Next
                         target.AllowAddNew = True
                     Next
-                    sr = statusType.StatusOK
+                    retVal = statusType.StatusOK
                 Case Else
                     appendToErrorStrings("WRITE ERROR! Unsupported schema version found for saving: " & sSchemaVersion)
-                    sr = statusType.SaveFailed
+                    retVal = statusType.SaveFailed
             End Select
             swOut.Close()
             fsOut.Close()
         End If
-        Return sr
+        Return retVal
     End Function
     Private Sub appendToErrorStrings(ByVal errorStr As String)
         ' The array grows by one and the message goes into the next-to-last slot. After n messages
@@ -396,17 +396,17 @@ parseError:
         Get
             ' Splits on the backslash and returns the last part. For example, "C:\data\a.scd"
             ' gives "a.scd". A name with no backslash is returned whole.
-            Dim fnParts() As String = sFileName.Split(Chr(92))
+            Dim fnParts() As String = sFileName.Split("\")
             Return fnParts(UBound(fnParts))
         End Get
     End Property
     ReadOnly Property FilePath() As String
         Get
-            Dim fnParts() As String = sFileName.Split(Chr(92))
+            Dim fnParts() As String = sFileName.Split("\")
             Dim path As String = ""
             Dim i As Integer
             For i = 0 To fnParts.Length - 2
-                path = path & CStr(IIf(i > 0, Chr(92), "")) & fnParts(i)
+                path = path & IIf(i > 0, "\", "") & fnParts(i)
             Next
             Return path
         End Get

@@ -71,7 +71,7 @@ Public Class frmMain
         ' btnSave takes the position of the hidden btnOpen.
         btnSave.Left = btnOpen.Left
 
-        Dim arrItem As classCommandRec = Nothing
+        Dim commandRec As classCommandRec = Nothing
         Dim arrDir() As String = System.Windows.Forms.Application.ExecutablePath.Split("\")
         ' Keeps every path part except the last two (the exe name and its folder). For example,
         ' C:\Game\bin\Editor.exe gives parts 0 to 1, so sDataPath is "C:\Game"; with only two
@@ -80,10 +80,10 @@ Public Class frmMain
             sDataPath = sDataPath & IIf(i = 0, "", "\") & arrDir(i)
         Next
 
-        arrItem = New classCommandRec
-        arrItem.CommandID = "GA"
-        arrItem.CommandName = "GoAround"
-        commandList.Add(arrItem)
+        commandRec = New classCommandRec
+        commandRec.CommandID = "GA"
+        commandRec.CommandName = "GoAround"
+        commandList.Add(commandRec)
 
         '---------------------------------------------
         'Preparing combo boxes with valid values -----
@@ -112,9 +112,7 @@ Public Class frmMain
 
         'populate combo box
         cbAirportList.Items.Clear()
-        ' The bound is fixed at 4 and not tied to arrAirportsCount, so adding an airport means
-        ' changing the array, the count and this loop together.
-        For i As Integer = 0 To 4
+        For i As Integer = 0 To arrAirportsCount
             cbAirportList.Items.Add(arrAirports(i).ToString)
         Next
         ' Setting the index raises SelectedIndexChanged and, with sPreviousAirport still empty,
@@ -167,7 +165,7 @@ Public Class frmMain
         'Let's process change in VIP checkbox -
         '--------------------------------------
 
-        If CType(Me.fgDataArrivals.Cols(e.Col), Column).Name = "VIP" Then
+        If Me.fgDataArrivals.Cols(e.Col).Name = "VIP" Then
 
             ' The hidden Flags column carries the VIP state as "V" or an empty string, and it is
             ' kept in step on every VIP edit.
@@ -192,7 +190,7 @@ Public Class frmMain
         'Let's process change in VIP checkbox -
         '--------------------------------------
 
-        If CType(Me.fgDataDepartures.Cols(e.Col), Column).Name = "VIP" Then
+        If Me.fgDataDepartures.Cols(e.Col).Name = "VIP" Then
 
             If Me.fgDataDepartures(e.Row, e.Col) = True Then
                 sItem = "V"
@@ -427,7 +425,7 @@ Public Class frmMain
     End Function
 
     Private Sub OpenExistingFile(ByVal bShowDialog As Boolean)
-        Dim statusOK As classScheduleDataParser.statusType
+        Dim status As classScheduleDataParser.statusType
         Dim sFileNameForImport As String = ""
 
         ' The form is disabled during the import. Both the dialog cancel and the normal end
@@ -469,11 +467,11 @@ Public Class frmMain
             ' it.
             scheduleParser = New classScheduleDataParser(pb)
 
-            statusOK = scheduleParser.ImportScheduleData(sFileNameForImport, fgDataDepartures, fgDataArrivals, Nothing, commandList)
+            status = scheduleParser.ImportScheduleData(sFileNameForImport, fgDataDepartures, fgDataArrivals, Nothing, commandList)
 
 
 
-            If statusOK = classScheduleDataParser.statusType.StatusOK Then
+            If status = classScheduleDataParser.statusType.StatusOK Then
                 reconfigureControls(True)
                 mtbSchemaVersion.Text = scheduleParser.SchemaVersion
                 mtbAirportName.Text = scheduleParser.AirportName
