@@ -222,7 +222,7 @@ Public Class frmMain
         EnableDisableSaveButton()
     End Sub
 
-    Private Sub lblScheduleName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mtbScheduleName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         EnableDisableSaveButton()
     End Sub
 

@@ -131,7 +131,7 @@ Public Class frmMain
     Private Sub mtbAirportName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         EnableDisableSaveButton()
     End Sub
-    Private Sub lblScheduleName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mtbScheduleName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
         EnableDisableSaveButton()
     End Sub
     Private Sub EnableDisableSaveButton()

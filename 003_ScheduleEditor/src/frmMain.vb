@@ -508,9 +508,7 @@ Public Class frmMain
         EnableDisableSaveButton()
     End Sub
 
-    Private Sub lblScheduleName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mtbScheduleName.TextChanged
-        ' The handler name differs from the control it handles; it re-checks the Save button on
-        ' every change to the schedule name.
+    Private Sub mtbScheduleName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mtbScheduleName.TextChanged
         EnableDisableSaveButton()
     End Sub
 
