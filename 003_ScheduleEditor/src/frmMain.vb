@@ -1,5 +1,3 @@
-Imports C1.Win.C1FlexGrid
-
 Public Class frmMain
 
     Dim bIsDeparturesChanged As Boolean = False
